@@ -534,7 +534,7 @@ Public Class IP_OPBillsTransfer
                         pbmcDto.INS_SLNO = hdInsSlno.Value
                         pbmcDto.SC_CODE = hdScCode.Value
                         pbmcDto.RPN_PTPAYABLE = CType(rptPharmTop.Items(i).FindControl("hdPharmTopRPN_PTPAYABLE"), System.Web.UI.HtmlControls.HtmlInputHidden).Value
-                        pbmcDto.RPN_FIANLPTPAYABLE = CType(rptPharmTop.Items(i).FindControl("hdPharmTopRPN_FINALPTPAYABLE"), System.Web.UI.HtmlControls.HtmlInputHidden).Value
+                        pbmcDto.RPN_FINALPTPAYABLE = CType(rptPharmTop.Items(i).FindControl("hdPharmTopRPN_FINALPTPAYABLE"), System.Web.UI.HtmlControls.HtmlInputHidden).Value
                         pbmcDto.BMN_CREDIT = CType(rptPharmTop.Items(i).FindControl("hdPharmTopBMN_CREDIT"), System.Web.UI.HtmlControls.HtmlInputHidden).Value
                         pbmcDto.RPN_TOTCOPAYMENT = CType(rptPharmTop.Items(i).FindControl("hdPharmTopRPN_TOTCOPAYMENT"), System.Web.UI.HtmlControls.HtmlInputHidden).Value
                         If Not CType(rptPharmTop.Items(i).FindControl("hdPharmTopBMD_EDDATE"), System.Web.UI.HtmlControls.HtmlInputHidden).Value = "" Then
