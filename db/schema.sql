@@ -325,7 +325,7 @@ CREATE TABLE ipadvance (
     opc_cardno VARCHAR,
     opc_cardname VARCHAR,
     opc_cardappcode VARCHAR,
-    opd_expdate TIMESTAMP,
+    opd_expdate VARCHAR,
     sw_code VARCHAR,
     bkc_code VARCHAR
 );

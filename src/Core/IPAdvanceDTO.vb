@@ -31,7 +31,7 @@ Namespace Cylaza.Mediware.CAS.Core
         Public Property Opc_cardno As String
         Public Property opc_cardname As String
         Public Property opc_cardappcode As String
-        Public Property opd_expdate As DateTime
+        Public Property opd_expdate As String
         Public Property sw_code As String
         Public Property BKC_code As String
     End Class
