@@ -18,6 +18,7 @@ if [ ! -f "$RUN/pg/PG_VERSION" ]; then
   runuser -u postgres -- "$PGBIN/initdb" -D "$RUN/pg" -A trust -U postgres >/dev/null
 fi
 runuser -u postgres -- "$PGBIN/pg_ctl" -D "$RUN/pg" -l "$RUN/pg/server.log" -w -o "-p 5433 -k /tmp -c listen_addresses=127.0.0.1" start >/dev/null
+export PGOPTIONS="-c client_min_messages=warning"
 psql="psql -h 127.0.0.1 -p 5433 -U postgres -v ON_ERROR_STOP=1 -q"
 [ "${1:-}" = --fresh ] && $psql -c "DROP DATABASE IF EXISTS opbills"
 if [ -z "$($psql -tAc "SELECT 1 FROM pg_database WHERE datname = 'opbills'")" ]; then
@@ -30,4 +31,5 @@ PATH="$ROOT/stubs:$PATH" MONO_IOMAP=all nohup fastcgi-mono-server4 /socket=tcp:1
 echo $! >"$RUN/fastcgi.pid"
 sed -e "s|@ROOT@|$ROOT|g" -e "s|@RUN@|$RUN|g" conf/nginx.conf >"$RUN/nginx.conf"
 nginx -c "$RUN/nginx.conf" -e "$RUN/nginx-error.log"
+for _ in $(seq 60); do curl -sf -o /dev/null http://127.0.0.1:8080/Login.aspx && break; sleep 1; done
 echo "OP bills transfer: http://127.0.0.1:8080/IP_OPBillsTransfer.aspx"

@@ -57,7 +57,7 @@
             <ContentTemplate>
                 <h3>OP bills transfer</h3>
                 <div id="lblMessage"></div>
-                Patient No <input type="text" id="txtPatientID" runat="server" autofocus />
+                Patient No <input type="text" id="txtPatientID" runat="server" />
                 <asp:Button ID="btnPatientSearch" runat="server" Text="Search" />
                 <span id="txtsaltn" runat="server"></span> Name: <span id="txtname" runat="server"></span>
                 Sex: <span id="txtsex" runat="server"></span> Age: <span id="txtage" runat="server"></span>
@@ -162,7 +162,7 @@
                         </tbody>
                     </table>
                     <div class="pager"></div>
-                    <table class="list">
+                    <table id="tblLabBottom" class="list">
                         <thead><tr><th>Service</th><th>Qty</th><th>Rate</th><th>Net amount</th></tr></thead>
                         <tbody>
                     <asp:Repeater ID="rptLabbottom" runat="server"><ItemTemplate>
@@ -232,7 +232,7 @@
                         </tbody>
                     </table>
                     <div class="pager"></div>
-                    <table class="list">
+                    <table id="tblPharmBottom" class="list">
                         <thead><tr><th>Item</th><th>Batch</th><th>Qty</th><th>MRP</th><th>Amount</th></tr></thead>
                         <tbody>
                     <asp:Repeater ID="rptPharmBottom" runat="server"><ItemTemplate>
@@ -243,7 +243,7 @@
                     <div class="pager"></div>
                 </div>
                 <div id="paneAdv" class="pane">
-                    <table class="list">
+                    <table id="tblAdv" class="list">
                         <thead><tr><th></th><th>Advance No</th><th>Date</th><th>Amount</th><th>Balance</th></tr></thead>
                         <tbody>
                     <asp:Repeater ID="rptAdv" runat="server"><ItemTemplate>
@@ -294,7 +294,7 @@
                         </tbody>
                     </table>
                     <div class="pager"></div>
-                    <table class="list">
+                    <table id="tblConsultationBottom" class="list">
                         <thead><tr><th>Service</th><th>Amount</th></tr></thead>
                         <tbody>
                     <asp:Repeater ID="rptBotConsulation" runat="server"><ItemTemplate>
