@@ -37,9 +37,7 @@ Namespace Cylaza.Mediware.CAS.Core
         End Sub
 
         Public Function GetClientIPAddress() As String
-            Dim request As HttpRequest = HttpContext.Current.Request
-            Dim forwarded As String = request.ServerVariables("HTTP_X_FORWARDED_FOR")
-            Return If(String.IsNullOrEmpty(forwarded), request.UserHostAddress, forwarded.Split(","c)(0).Trim())
+            Return HttpContext.Current.Request.UserHostAddress
         End Function
 
     End Class
