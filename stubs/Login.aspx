@@ -8,7 +8,7 @@
             Session("HoCode") = Request.Form("HoCode")
             Session("IpCounter") = Request.Form("IpCounter")
             Dim returnUrl As String = Request.QueryString("ReturnUrl")
-            Response.Redirect(If(String.IsNullOrEmpty(returnUrl) OrElse Not returnUrl.StartsWith("/"), "~/IP_OPBillsTransfer.aspx", returnUrl))
+            Response.Redirect(If(String.IsNullOrEmpty(returnUrl), "~/IP_OPBillsTransfer.aspx", returnUrl))
         End If
     End Sub
 </script>
