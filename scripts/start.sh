@@ -26,7 +26,7 @@ if [ -z "$($psql -tAc "SELECT 1 FROM pg_database WHERE datname = 'opbills'")" ];
   $psql -d opbills -f db/schema.sql
 fi
 
-PATH="$ROOT/stubs:$PATH" MONO_IOMAP=all nohup fastcgi-mono-server4 /socket=tcp:127.0.0.1:9001 /applications=/:"$ROOT/src" \
+PATH="$ROOT/stubs:$PATH" nohup fastcgi-mono-server4 /socket=tcp:127.0.0.1:9001 /applications=/:"$ROOT/src" \
   >"$RUN/fastcgi.log" 2>&1 &
 echo $! >"$RUN/fastcgi.pid"
 sed -e "s|@ROOT@|$ROOT|g" -e "s|@RUN@|$RUN|g" conf/nginx.conf >"$RUN/nginx.conf"
