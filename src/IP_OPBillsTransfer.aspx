@@ -34,7 +34,7 @@
             $('table.list').each(function () {
                 var rows = $(this).find('tbody tr'), pager = $(this).next('.pager').empty();
                 for (var p = 0; rows.length > 10 && p * 10 < rows.length; p++)
-                    $('<a href="#">' + (p + 1) + '</a> ').data('p', p).appendTo(pager).click(function () { rows.hide().slice($(this).data('p') * 10).slice(0, 10).show(); return false; });
+                    $('<a href="#">' + (p + 1) + '</a>').data('p', p).appendTo(pager).after(' ').click(function () { rows.hide().slice($(this).data('p') * 10).slice(0, 10).show(); return false; });
                 rows.hide().slice(0, 10).show();
             });
         }

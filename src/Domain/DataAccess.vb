@@ -8,7 +8,7 @@ Namespace Cylaza.Mediware.CAS.Domain
     Friend Class DataAccess
 
         Public Shared Function OpenConnection() As NpgsqlConnection
-            Dim cn As New NpgsqlConnection(ConfigurationManager.ConnectionStrings("Mediware").ConnectionString)
+            Dim cn As New NpgsqlConnection(ConfigurationManager.ConnectionStrings("opbills").ConnectionString)
             cn.Open()
             Return cn
         End Function
