@@ -144,7 +144,7 @@ Public Class IP_OPBillsTransfer
             Else
                 dt = _ipAdmissionBLL.CheckBlockedPatient(Ptno)
                 If dt.Rows.Count > 0 Then
-                    _genFunc.RunScript(Me, "ShowError('Warning','" & dt.Rows(0)("reason").ToString & "')", True)
+                    _genFunc.RunScript(Me, "ShowError('Warning','" & System.Web.HttpUtility.JavaScriptStringEncode(dt.Rows(0)("reason").ToString) & "')", True)
                     If dt.Rows(0)("Ptc_Stop").ToString = "Y" Then
                         txtPatientID.Focus()
                         Exit Sub
@@ -240,6 +240,7 @@ Public Class IP_OPBillsTransfer
             _genFun.RunScript(Page, "setPageNation();")
         Catch ex As Exception
             _genFunc.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & System.Web.HttpContext.Current.Request.RawUrl, ex)
+            _genFunc.RunScript(Me, "ShowError('Error','Data cannot be loaded');", True)
         End Try
     End Sub
 
@@ -746,7 +747,7 @@ Public Class IP_OPBillsTransfer
                         advanceDto.CheqNo = CType(rptAdv.Items(j).FindControl("hdAdvARC_CHEQUNO"), System.Web.UI.HtmlControls.HtmlInputHidden).Value
                         If CType(rptAdv.Items(j).FindControl("hdAdvARC_CHEQDATE"), System.Web.UI.HtmlControls.HtmlInputHidden).Value <> "" Then
                             _genFun.ConvertToDate(CType(rptAdv.Items(j).FindControl("hdAdvARC_CHEQDATE"), System.Web.UI.HtmlControls.HtmlInputHidden).Value, CheqDate, "dd/MM/yyyy")
-                            advanceDto.CheqDate = CType(rptAdv.Items(j).FindControl("hdAdvARC_CHEQDATE"), System.Web.UI.HtmlControls.HtmlInputHidden).Value
+                            advanceDto.CheqDate = CheqDate
                         Else
                             advanceDto.CheqDate = DateTime.MinValue
                         End If
@@ -843,6 +844,7 @@ Public Class IP_OPBillsTransfer
             End If
         Catch ex As Exception
             _genFunc.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & System.Web.HttpContext.Current.Request.RawUrl, ex)
+            _genFunc.RunScript(Me, "ShowError('Error','Data cannot be saved');", True)
         End Try
     End Sub
 #End Region
@@ -968,7 +970,7 @@ Public Class IP_OPBillsTransfer
                         phNetGrossAmount = FormatNumber(phGrossAmount - phDiscAmt, decimalCount, , , TriState.False)
                     Else
                         phDiscAmt = 0
-                        phNetGrossAmount = 0
+                        phNetGrossAmount = phGrossAmount - phDiscAmt
                     End If
                 ElseIf Copaybaseon = "D" Then
                     If phCoPer > 0 And phGrossAmount > 0 And phCoPayamt = 0 Then
@@ -1102,6 +1104,7 @@ Public Class IP_OPBillsTransfer
             _DtRow("CgstCr") = cgstCreditAmount
         Catch ex As Exception
             _genFun.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & System.Web.HttpContext.Current.Request.RawUrl, ex)
+            Throw
         End Try
     End Sub
 

@@ -7,6 +7,7 @@ Public Class RuleTests
     <InlineData("INSERT INTO deathregister VALUES (@pt)", "Already entered in death register cannot enter", False)>
     <InlineData("INSERT INTO blockedpatient VALUES (@pt, 'Bills unpaid', 'Y')", "Bills unpaid", False)>
     <InlineData("INSERT INTO blockedpatient VALUES (@pt, 'Known allergy', 'N')", "Known allergy", True)>
+    <InlineData("INSERT INTO blockedpatient VALUES (@pt, 'Patient''s dues', 'N')", "Patient\u0027s dues", True)>
     Public Sub SearchWarnsAndStopsWhereThePatientCannotBeTransferredTo(ByVal setUp As String, ByVal warning As String, ByVal listed As Boolean)
         Dim pt As String = NewPatient()
         OpBills(pt)
@@ -36,12 +37,14 @@ Public Class RuleTests
         Assert.Equal(0L, Run("SELECT COUNT(*) FROM labbill WHERE ip_no = 'IP' || @pt", "pt", pt))
     End Sub
 
-    <Fact>
-    Public Sub TransferWritesNothingWhenOneRowCannotBeTransferred()
+    <Theory>
+    <InlineData("UPDATE labbill SET bmc_transfer = 'Y' WHERE bmc_slno = @pt || '-L2'")>
+    <InlineData("UPDATE phbilldetl SET bdn_loose = 5, itn_breakqty = 0 WHERE bmc_slno = @pt || '-PH1'")>
+    Public Sub TransferWritesNothingWhenOneRowCannotBeTransferred(ByVal setUp As String)
         Dim pt As String = NewPatient()
         OpBills(pt)
         Dim browser As Browser = Searched(pt)
-        Run("UPDATE labbill SET bmc_transfer = 'Y' WHERE bmc_slno = @pt || '-L2'", "pt", pt)
+        Run(setUp, "pt", pt)
         Assert.Contains("Data cannot be saved", browser.Click("btnTransfer", browser.Box(pt & "-L1"), "on", browser.Box(pt & "-L2"), "on", browser.Box(pt & "-PH1"), "on"))
         Assert.Equal("0 IP bills, L1 N, PH1 N", Run(
             "SELECT (SELECT COUNT(*) FROM labbill WHERE ip_no = 'IP' || @pt) + (SELECT COUNT(*) FROM phbill WHERE ip_no = 'IP' || @pt) || ' IP bills, L1 ' ||
@@ -86,11 +89,12 @@ Public Class RuleTests
     End Sub
 
     <Theory>
-    <InlineData("N", "100.00 90.00 0.00 18.00 10.00 T")>
-    <InlineData("G", "100.00 90.00 0.00 20.00 10.00 T")>
-    <InlineData("D", "100.00 92.00 0.00 20.00 8.00 T")>
-    Public Sub PharmacyLineCoPaymentIsReckonedOnWhatTheInsuranceSays(ByVal coPayBasedOn As String, ByVal expected As String)
-        Assert.Equal(expected, TransferPharmacyLine(Hospital(), 100, 50, 0, 10, 20, coPayBasedOn))
+    <InlineData("N", 10, "100.00 90.00 0.00 18.00 10.00 T")>
+    <InlineData("G", 10, "100.00 90.00 0.00 20.00 10.00 T")>
+    <InlineData("G", 0, "100.00 100.00 0.00 20.00 0.00 T")>
+    <InlineData("D", 10, "100.00 92.00 0.00 20.00 8.00 T")>
+    Public Sub PharmacyLineCoPaymentIsReckonedOnWhatTheInsuranceSays(ByVal coPayBasedOn As String, ByVal discount As Decimal, ByVal expected As String)
+        Assert.Equal(expected, TransferPharmacyLine(Hospital(), 100, 50, 0, discount, 20, coPayBasedOn))
     End Sub
 
     <Theory>
