@@ -95,10 +95,10 @@ Public Class IP_OPBillsTransfer
     Protected Sub btnPatientSearch_Click(sender As Object, e As EventArgs) Handles btnPatientSearch.Click
         Dim InsSlno As String
         Try
-            Ptno = txtPatientID.Value.ToString()
+            Ptno = txtPatientID.Value
             Ptno = (New PatientBLL).PatientNumberConvert(Ptno.Trim())
             txtPatientID.Value = Ptno
-            hdnPatNo.Value = Ptno.ToString
+            hdnPatNo.Value = Ptno
             PtName = _ipAdmissionBLL.GetPatientName(Ptno)
             If PtName = "" Then
                 _genFunc.RunScript(Me, "ShowError('Warning','No such patient number is available')", True)
@@ -109,7 +109,7 @@ Public Class IP_OPBillsTransfer
                 Exit Sub
             End If
             ipno = _BillBLL.CheckPatientAdmittedStatus(Ptno)
-            hdnIpno.Value = ipno.ToString
+            hdnIpno.Value = ipno
             If ipno = "N" Then
                 _genFunc.RunScript(Me, "ShowError('Warning','Patient not admitted')", True)
                 txtPatientID.Focus()
@@ -199,7 +199,7 @@ Public Class IP_OPBillsTransfer
             Else
                 VisitNumbers += "'"
             End If
-            hdnVisitNumbers.Value = VisitNumbers.ToString
+            hdnVisitNumbers.Value = VisitNumbers
             hdOpInsSlno.Value = InsSlno
             dt = _ipAdmissionBLL.GetLabDataOpTransfer(Ptno, ipno, VisitNumbers)
             rptLabTop.DataSource = dt
@@ -628,7 +628,6 @@ Public Class IP_OPBillsTransfer
                                                 ItemMrp = CalcMrp
                                                 OrgMrp = CalcMrp
                                             Else
-                                                MrpWithTax = MrpWithTax
                                                 ItemMrp = MrpWithTax
                                                 OrgMrp = Val(pharmData.Rows(k)("ITN_ORIGINALMRP"))
                                             End If
@@ -1020,13 +1019,11 @@ Public Class IP_OPBillsTransfer
                     If phTaxAmount > 0 Then
                         phCessAmt = phNetGrossAmount * phCessPer / 100
                     End If
-                    phTaxAmount = phTaxAmount
                 Else
                     phTaxAmount = phGrossAmount * taxper / 100
                     If phTaxAmount > 0 Then
                         phCessAmt = phGrossAmount * phCessPer / 100
                     End If
-                    phTaxAmount = phTaxAmount
                 End If
             Else
                 phTaxAmount = 0
@@ -1037,11 +1034,11 @@ Public Class IP_OPBillsTransfer
                 phTaxAmount = Math.Round(CDbl(phTaxAmount), CInt(decimalCount))
                 phCessAmt = Math.Round(CDbl(phCessAmt), CInt(decimalCount))
             ElseIf hidGst.Value = "Y" Then         ''Truncate for GSt
-                phTaxAmount = Math.Truncate(CDec(phTaxAmount) * (10 ^ decimalCount)) / (10 ^ decimalCount)
+                phTaxAmount = Math.Truncate(phTaxAmount * (10 ^ decimalCount)) / (10 ^ decimalCount)
                 Dim scaledTax As Double = phTaxAmount * (10 ^ decimalCount)
                 scaledTax = Math.Round(scaledTax, CInt(decimalCount))
                 If scaledTax Mod 2 <> 0 Then
-                    phTaxAmount = CDec(phTaxAmount) + (1 / (10 ^ decimalCount))
+                    phTaxAmount = phTaxAmount + (1 / (10 ^ decimalCount))
                 End If
             End If
 
