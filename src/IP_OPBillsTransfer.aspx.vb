@@ -24,9 +24,6 @@ Public Class IP_OPBillsTransfer
     Dim admDate As DateTime
     Dim bmcSlNo As String = ""
     Dim InsSlno As String = ""
-    Dim ScCode As String = ""
-    Dim BedCode As String = ""
-    Dim RcCode As String = ""
     Dim CheckedCount As Integer = 0
     Dim decimalCount As New Decimal
 #Region "Page Level Events"
@@ -36,21 +33,16 @@ Public Class IP_OPBillsTransfer
         _genFun.RunScript(Me, "Tabsetting();", False)
         _genFunc.RunScript(Me, "$('#Loading').css('display', 'none');", True)
         _genFun.RunScript(Page, " setPageNation();ApplyClass();")
-        Dim HospitalSettings As New Cylaza.Mediware.CAS.Core.HospitalSettingsDto
-        Dim objHospitalSettings As New Cylaza.Mediware.CAS.Core.HospitalDto
         Dim objBLL As New HospitalBLL
         Dim Criteria As New Cylaza.Mediware.CAS.Core.Criteria
         Dim objSettings As New SettingsBLL
-        HospitalSettings = objSettings.GetHospitalSettings()
-        Dim daohospital As HospitalDto = Nothing
-        daohospital = New HospitalDto()
-        daohospital = objBLL.Retrieve(Criteria).ElementAtOrDefault(0)
+        Dim HospitalSettings As Cylaza.Mediware.CAS.Core.HospitalSettingsDto = objSettings.GetHospitalSettings()
+        Dim daohospital As HospitalDto = objBLL.Retrieve(Criteria).ElementAtOrDefault(0)
         decimalCount = Convert.ToDecimal(daohospital.HospitalDecimal)
         hidDecimalcount.Value = decimalCount
         If Not IsPostBack Then
             Dim objBill As New PharmacyBLL
-            Dim dt As New DataTable
-            dt = objBill.GetHospital(Session("HoCode"))
+            Dim dt As DataTable = objBill.GetHospital(Session("HoCode"))
             If dt.Rows.Count > 0 Then
                 hdnIPTaxMode.Value = dt.Rows(0)("MHC_PHTAXCALCINPATIENTMODE").ToString()
                 hdnNillTaxCode.Value = dt.Rows(0)("MHC_NILTXCODE").ToString()
@@ -120,8 +112,7 @@ Public Class IP_OPBillsTransfer
             End If
             dt = _ipAdmissionBLL.GetOPTransferData(ipno)
             If dt.Rows.Count > 0 Then
-                Dim admDateText As String = ""
-                admDateText = dt.Rows(0)("IPD_DATE").ToString()
+                Dim admDateText As String = dt.Rows(0)("IPD_DATE").ToString()
                 _genFun.ConvertToDate(admDateText, admDate, "dd/MM/yyyy")
                 hdBedCode.Value = dt.Rows(0)("bd_code").ToString
                 hdScCode.Value = dt.Rows(0)("sc_code").ToString
@@ -207,7 +198,6 @@ Public Class IP_OPBillsTransfer
             If dt.Rows.Count > 0 Then
                 LabBillSlNo = dt.Rows(0)("BMC_SLNO").ToString
             End If
-            dt = Nothing
             dt = _ipAdmissionBLL.GetLabBillDetlOpTransfer(LabBillSlNo)
             rptLabbottom.DataSource = dt
             rptLabbottom.DataBind()
@@ -217,7 +207,6 @@ Public Class IP_OPBillsTransfer
             If dt.Rows.Count > 0 Then
                 PhBillSlNo = dt.Rows(0)("BMC_SLNO").ToString
             End If
-            dt = Nothing
             dt = _ipAdmissionBLL.GetPharmacyBillDetlOpTransfer(PhBillSlNo)
             rptPharmBottom.DataSource = dt
             rptPharmBottom.DataBind()
@@ -228,7 +217,6 @@ Public Class IP_OPBillsTransfer
             If dt.Rows.Count > 0 Then
                 ConslNo = dt.Rows(0)("Rpc_Slno").ToString
             End If
-            dt = Nothing
             dt = _ipAdmissionBLL.GetConsultationDetlOpTransfer(ConslNo)
             rptBotConsulation.DataSource = dt
             rptBotConsulation.DataBind()
@@ -267,7 +255,6 @@ Public Class IP_OPBillsTransfer
     End Sub
 
     Protected Sub btnLabDetail_Click(sender As Object, e As EventArgs) Handles btnLabDetail.Click
-        dt = Nothing
         dt = _ipAdmissionBLL.GetLabBillDetlOpTransfer(hidSlno.Value)
         rptLabbottom.DataSource = dt
         rptLabbottom.DataBind()
@@ -275,7 +262,6 @@ Public Class IP_OPBillsTransfer
     End Sub
 
     Protected Sub btnPharmDetail_Click(sender As Object, e As EventArgs) Handles btnPharmDetail.Click
-        dt = Nothing
         dt = _ipAdmissionBLL.GetPharmacyBillDetlOpTransfer(hidSlno.Value)
         rptPharmBottom.DataSource = dt
         rptPharmBottom.DataBind()
@@ -283,7 +269,6 @@ Public Class IP_OPBillsTransfer
     End Sub
 
     Protected Sub btnConsulationDetail_Click(sender As Object, e As EventArgs) Handles btnConsulationDetail.Click
-        dt = Nothing
         dt = _ipAdmissionBLL.GetConsultationDetlOpTransfer(hidSlno.Value)
         rptBotConsulation.DataSource = dt
         rptBotConsulation.DataBind()
@@ -292,8 +277,6 @@ Public Class IP_OPBillsTransfer
 
     Protected Sub btnChangeInsurance_Click(sender As Object, e As EventArgs) Handles btnChangeInsurance.Click
         Try
-            Dim lab As New DataTable
-            Dim phar As New DataTable
             Dim pharmData As New DataTable
             Dim billMastList As New List(Of billMastDto)
             Dim Advances As New List(Of IPAdvanceDTO)
@@ -600,7 +583,6 @@ Public Class IP_OPBillsTransfer
                                 Dim OrgMrp As Double = 0
                                 Dim MrpWithTax As Double = 0
                                 Dim CalcMrp As Double = 0
-                                Dim BillMrp As Decimal = Val(pbilldtlDto.ITN_MRP)
                                 Dim FormattedMrp, FormattedOrgMrp, FormattedTaxMrp As Decimal
                                 If hdnIPTaxMode.Value = "N" Then
                                     TaxAmt = Val(pharmData.Rows(k)("ITN_MRP")) * pharmData.Rows(k)("TXN_SALPER") / 100
@@ -888,9 +870,7 @@ Public Class IP_OPBillsTransfer
             Dim sgstCreditAmount As Decimal
 
             Dim objPharBLL As PharmacyBLL = New PharmacyBLL
-            Dim tbApp As New DataTable
-            Dim tbTax As New DataTable
-            tbApp = objPharBLL.GetTaxRequiredParameter(hdnIpno.Value, "")
+            Dim tbApp As DataTable = objPharBLL.GetTaxRequiredParameter(hdnIpno.Value, "")
             Dim phTaxonNet As String
             Dim taxReq As String
             If tbApp.Rows.Count > 0 Then
@@ -924,8 +904,7 @@ Public Class IP_OPBillsTransfer
                 phSaleQty = phQty * Val(phMedStrip)
             End If
             If hdInsSlno.Value <> "" Or hdScCode.Value <> "" Then
-                Dim COPAYMENTDT As New DataTable
-                COPAYMENTDT = objPharBLL.GetCoPayDetailsFromPatInsurance(hdInsSlno.Value, Session("HoCode"), hdScCode.Value)
+                Dim COPAYMENTDT As DataTable = objPharBLL.GetCoPayDetailsFromPatInsurance(hdInsSlno.Value, Session("HoCode"), hdScCode.Value)
                 If COPAYMENTDT Is Nothing Then
                 ElseIf COPAYMENTDT.Rows.Count > 0 Then
                     Copaybaseon = COPAYMENTDT.Rows(0)("IP_COPERBASEDON").ToString()
@@ -1010,8 +989,6 @@ Public Class IP_OPBillsTransfer
                 End If
                 phNetGrossAmount = FormatNumber(phGrossAmount - phDiscAmt, decimalCount, , , TriState.False)
             End If
-
-            Dim isTaxable As String = "Y"
 
             If hdnIPTaxMode.Value = "Y" And taxReq = "Y" Then
                 If phTaxonNet = "Y" Then
