@@ -285,7 +285,7 @@ Public Class IP_OPBillsTransfer
             Dim bmcDto As billMastDto
             Dim pbmcDto As OPBillTransferDto
             Dim advanceDto As IPAdvanceDTO
-            Dim AdvList As New List(Of ReceiptDTO)
+            Dim receiptList As New List(Of ReceiptDTO)
             Dim receiptItem As ReceiptDTO
 
             Dim billdtlDto As billdetlDto
@@ -793,12 +793,12 @@ Public Class IP_OPBillsTransfer
                         receiptItem.Pd_Code = hdRcCode.Value
                         receiptItem.Sw_Code = hdBedCode.Value
                         receiptItem.Vsc_SlNo = hdnIpno.Value
-                        AdvList.Add(receiptItem)
+                        receiptList.Add(receiptItem)
                     End If
                 Next
             End With
             If CheckedCount > 0 Then
-                If _ipAdmissionBLL.SaveOpBillTransfer(billMastList, opTransfer, Advances, AdvList, hdnIpno.Value, hdnTaxRqd.Value, If(chkAllReq.Checked, hdnVisitNumbers.Value, "")) Then
+                If _ipAdmissionBLL.SaveOpBillTransfer(billMastList, opTransfer, Advances, receiptList, hdnIpno.Value, hdnTaxRqd.Value, If(chkAllReq.Checked, hdnVisitNumbers.Value, "")) Then
                     _genFunc.RunScript(Me, "ShowError('Info','Data transferred successfully');", True)
                     LoadData()
                     _genFun.CheckSession()
